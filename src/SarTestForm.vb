@@ -1,6 +1,6 @@
 Public Class SarTestForm
     Public Plot = 500
-    Private Sub SarTestForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SarTestForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim SporY(Plot) As Integer
         Dim SporData(2 * Plot + 3) As Byte
         Dim YY(19) As Byte
@@ -17,7 +17,7 @@ Public Class SarTestForm
         Next
         If System.IO.File.Exists("Ans.dat") Then Kill("Ans.dat")
         Do
-            ' Load never returns; the button text is the run flag, and DoEvents lets Start_Click
+            ' Shown never returns; the button text is the run flag, and DoEvents lets Start_Click
             ' change it.
             Do While Start.Text = "Start"
                 System.Threading.Thread.Sleep(1)
@@ -76,7 +76,7 @@ Public Class SarTestForm
     End Sub
 
     Private Sub SarTestForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' End stops the Load loop, which would otherwise keep running.
+        ' End stops the Shown loop, which would otherwise keep running.
         Port.Close()
         End
     End Sub
