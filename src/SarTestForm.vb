@@ -50,14 +50,16 @@ Public Class SarTestForm
                 ' Drops stale bytes so the read starts at the new reply.
                 Port.DiscardInBuffer()
                 Port.Write(SendHex, 0, 32)
-                ' A reply is Plot*2+4 bytes (1004 for 500), and the read waits for all of it.
-                Do While Port.BytesToRead < Plot * 2 + 4
+                ' A reply is Plot*2+4 bytes (1004 for 500), and the read waits for all of it, or
+                ' for Stop, which leaves a short reply unwritten.
+                Do While Port.BytesToRead < Plot * 2 + 4 AndAlso Start.Text = "Stop"
                     System.Threading.Thread.Sleep(1)
                     My.Application.DoEvents()
                 Loop
+                If Port.BytesToRead < Plot * 2 + 4 Then Exit Do
                 Port.Read(SporData, 0, Plot * 2 + 4)
                 For I = 0 To Plot - 1
-                    SporY(I) = SporData(I) + SporData(I + 1) * 256
+                    SporY(I) = SporData(2 * I) + SporData(2 * I + 1) * 256
                 Next
                 My.Computer.FileSystem.WriteAllBytes("Ans.dat", SporData, True)
                 My.Computer.FileSystem.WriteAllBytes("Ans.dat", YY, True)

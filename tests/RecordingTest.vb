@@ -16,6 +16,18 @@ Public Class RecordingTest
         WaitFor(Function() Not File.Exists("Ans.dat"))
         ' The window is on screen: it gets painted.
         WaitFor(Function() Painted)
+        ' Plot goes out in 16 bits, so 65546 gets a 10-sample reply, short of what is awaited:
+        ' Stop must end that wait and write nothing of it.
+        Form.Invoke(Sub()
+                        Form.Plot = 65546
+                        CType(Form.Controls("Start"), Button).PerformClick()
+                    End Sub)
+        Thread.Sleep(1000)
+        Form.Invoke(Sub()
+                        CType(Form.Controls("Start"), Button).PerformClick()
+                        Form.Plot = 500
+                    End Sub)
+        Thread.Sleep(1000)
         ' 24 MHz is 240000 = &H3A980 in 100 Hz units; 433.92 MHz is 4339200 = &H423600.
         Dim Length = Record(Form, "24", {&H80, &HA9, &H3, 0}, 0)
         Record(Form, "433.92", {0, &H36, &H42, 0}, Length)
