@@ -1,8 +1,8 @@
 Public Class SarTestForm
     Public Plot = 500
     Private Sub SarTestForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        Dim SporY(Plot) As Integer
-        Dim SporData(2 * Plot + 3) As Byte
+        Dim Samples(Plot) As Integer
+        Dim Reply(2 * Plot + 3) As Byte
         Dim YY(19) As Byte
         Dim I As Integer
         Dim SendHex(31) As Byte
@@ -57,11 +57,11 @@ Public Class SarTestForm
                     My.Application.DoEvents()
                 Loop
                 If Port.BytesToRead < Plot * 2 + 4 Then Exit Do
-                Port.Read(SporData, 0, Plot * 2 + 4)
+                Port.Read(Reply, 0, Plot * 2 + 4)
                 For I = 0 To Plot - 1
-                    SporY(I) = SporData(2 * I) + SporData(2 * I + 1) * 256
+                    Samples(I) = Reply(2 * I) + Reply(2 * I + 1) * 256
                 Next
-                My.Computer.FileSystem.WriteAllBytes("Ans.dat", SporData, True)
+                My.Computer.FileSystem.WriteAllBytes("Ans.dat", Reply, True)
                 My.Computer.FileSystem.WriteAllBytes("Ans.dat", YY, True)
                 Beep()
             Loop Until Start.Text = "Start"
