@@ -3,7 +3,7 @@ Public Class SarTestForm
     Private Sub SarTestForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim Samples(Plot) As Integer
         Dim Reply(2 * Plot + 3) As Byte
-        Dim YY(19) As Byte
+        Dim FrameEnd(19) As Byte
         Dim I As Integer
         Dim SendHex(31) As Byte
         Me.Show()
@@ -13,7 +13,7 @@ Public Class SarTestForm
         Port.Open()
         ' Twenty 255 bytes mark the end of each frame in Ans.dat.
         For I = 0 To 19
-            YY(I) = 255
+            FrameEnd(I) = 255
         Next
         If System.IO.File.Exists("Ans.dat") Then Kill("Ans.dat")
         Do
@@ -23,15 +23,15 @@ Public Class SarTestForm
                 System.Threading.Thread.Sleep(1)
                 My.Application.DoEvents()
             Loop
-            Dim FF As Integer
+            Dim Frequency As Integer
             ' Frequency is sent in 100 Hz units, low byte first: 24 MHz gives 240000 = &H3A980,
             ' sent as 80 A9 03 00.
-            FF = Val(Center.Text) * 10000 And &H7FFFFFFF
+            Frequency = Val(Center.Text) * 10000 And &H7FFFFFFF
             SendHex(0) = &H55
-            SendHex(1) = FF Mod 256
-            SendHex(2) = (FF \ 256) Mod 256
-            SendHex(3) = (FF \ 65536) Mod 256
-            SendHex(4) = (FF \ 16777216) Mod 256
+            SendHex(1) = Frequency Mod 256
+            SendHex(2) = (Frequency \ 256) Mod 256
+            SendHex(3) = (Frequency \ 65536) Mod 256
+            SendHex(4) = (Frequency \ 16777216) Mod 256
             SendHex(5) = 0
             SendHex(6) = 0
             SendHex(7) = Plot Mod 256
@@ -62,7 +62,7 @@ Public Class SarTestForm
                     Samples(I) = Reply(2 * I) + Reply(2 * I + 1) * 256
                 Next
                 My.Computer.FileSystem.WriteAllBytes("Ans.dat", Reply, True)
-                My.Computer.FileSystem.WriteAllBytes("Ans.dat", YY, True)
+                My.Computer.FileSystem.WriteAllBytes("Ans.dat", FrameEnd, True)
                 Beep()
             Loop Until Start.Text = "Start"
         Loop
